@@ -15,20 +15,17 @@ Public Class BackPackAPITests
     Implements IDisposable
 
     Private Const ApiKey As String = "test-key"
-    Private Shared ReadOnly Service As New Lazy(Of Integer)(Function() StartService())
     Private Shared _pageCount As Integer
 
     Private ReadOnly _form As New BackPackAPI
     Private ReadOnly _messages As New Dictionary(Of Form, String)
     Private ReadOnly _dismisser As New System.Windows.Forms.Timer With {.Interval = 50}
 
-    Private Shared Function StartService() As Integer
+    Shared Sub New()
         Stubs.PageService.Start(New Uri(String.Format(ConfigurationManager.AppSettings("ServiceUrl"), "acme")).Port, ApiKey)
-        Return 0
-    End Function
+    End Sub
 
     Public Sub New()
-        Service.Value.ToString()
         AddHandler _dismisser.Tick, AddressOf DismissMessageBoxes
         _dismisser.Start()
         _form.Show()
@@ -43,7 +40,7 @@ Public Class BackPackAPITests
     Private Sub DismissMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
         For Each box As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If box IsNot _form AndAlso box.Visible AndAlso Not _messages.ContainsKey(box) Then
-                ' The message box keeps its text in a private field.
+                ' Mono's message box keeps its text in a private field.
                 _messages(box) = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)
                 box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
             End If
@@ -181,7 +178,6 @@ Public Class BackPackAPITests
     Public Sub UpdateTitleIsShown()
         Connect()
         Dim title As String = CreatePage("Renamed")
-        _form.RadioButton4.Checked = True
         _form.txtPageTitle.Text = title & " renamed"
 
         Submit(_form.RadioButton4)
@@ -217,7 +213,6 @@ Public Class BackPackAPITests
         Connect()
         Dim other As String = CreatePage("Link target")
         Dim title As String = CreatePage("Linked")
-        _form.RadioButton7.Checked = True
         _form.txtOther.Text = other
 
         Submit(_form.RadioButton7)
@@ -231,7 +226,6 @@ Public Class BackPackAPITests
     Public Sub SharePageIsShownAndUnshareRemovesTheAddresses()
         Connect()
         CreatePage("Shared")
-        _form.RadioButton9.Checked = True
         _form.txtOther.Text = "a@example.org, b@example.org"
         _form.chkPublic.Checked = True
 
