@@ -102,7 +102,7 @@ Public Module PageService
                 page.Description = request.<page>.<description>.Value
             Case "duplicate"
                 Dim title As String = "Copy of " + page.Title
-                While _pages.Values.Any(Function(p) p.Title = title)
+                While TitleIsTaken(title)
                     title = "Copy of " + title
                 End While
                 Return Answer(AddPage(title, page.Description))
@@ -143,10 +143,14 @@ Public Module PageService
 
     ''' <summary>The form keys its page list by title, so a title is given to one page only.</summary>
     Private Sub CheckTitleIsFree(ByVal title As String)
-        If String.IsNullOrEmpty(title) OrElse _pages.Values.Any(Function(p) p.Title = title) Then
+        If String.IsNullOrEmpty(title) OrElse TitleIsTaken(title) Then
             Throw New InvalidOperationException("The title is empty or taken: " + title)
         End If
     End Sub
+
+    Private Function TitleIsTaken(ByVal title As String) As Boolean
+        Return _pages.Values.Any(Function(p) p.Title = title)
+    End Function
 
     Private Function Answer(ByVal page As Page) As XElement
         Return <response success="true">
