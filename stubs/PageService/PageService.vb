@@ -96,16 +96,12 @@ Public Module PageService
                 Next
                 Return <response success="true"/>
             Case "update_title"
-                CheckTitleIsFree(request.<page>.<title>.Value)
+                CheckTitleIsGiven(request.<page>.<title>.Value)
                 page.Title = request.<page>.<title>.Value
             Case "update_body"
                 page.Description = request.<page>.<description>.Value
             Case "duplicate"
-                Dim title As String = "Copy of " + page.Title
-                While TitleIsTaken(title)
-                    title = "Copy of " + title
-                End While
-                Return Answer(AddPage(title, page.Description))
+                Return Answer(AddPage("Copy of " + page.Title, page.Description))
             Case "link"
                 Dim linked As Page = Nothing
                 If Not _pages.TryGetValue(Integer.Parse(request.<linked_page_id>.Value), linked) Then
@@ -134,23 +130,18 @@ Public Module PageService
     End Function
 
     Private Function AddPage(ByVal title As String, ByVal description As String) As Page
-        CheckTitleIsFree(title)
+        CheckTitleIsGiven(title)
         Dim page As New Page With {.Id = _nextId, .Title = title, .Description = description}
         _nextId += 1
         _pages.Add(page.Id, page)
         Return page
     End Function
 
-    ''' <summary>The form keys its page list by title, so a title is given to one page only.</summary>
-    Private Sub CheckTitleIsFree(ByVal title As String)
-        If String.IsNullOrEmpty(title) OrElse TitleIsTaken(title) Then
-            Throw New InvalidOperationException("The title is empty or taken: " + title)
+    Private Sub CheckTitleIsGiven(ByVal title As String)
+        If String.IsNullOrEmpty(title) Then
+            Throw New InvalidOperationException("The title is empty.")
         End If
     End Sub
-
-    Private Function TitleIsTaken(ByVal title As String) As Boolean
-        Return _pages.Values.Any(Function(p) p.Title = title)
-    End Function
 
     Private Function Answer(ByVal page As Page) As XElement
         Return <response success="true">
