@@ -24,6 +24,8 @@ Public Class BackPackAPI
     End Sub
 
     Private Sub btnLoadPages_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadPages.Click
+        ' The request is built anew from the boxes, so credentials edited since are used.
+        If CredentialsAreLoaded() Then InitializeBackPackRequest()
         LoadPages()
     End Sub
 
@@ -174,6 +176,11 @@ Public Class BackPackAPI
 
         End If
 
+        If _request Is Nothing Then
+            MessageBox.Show("Please specify your account name and API Key.")
+            Exit Sub
+        End If
+
         ' Stays Nothing for an unknown operation, so no thread is started.
         Dim ts As ThreadStart = Nothing
 
@@ -297,18 +304,22 @@ Public Class BackPackAPI
     End Sub
     ''' <summary>
     ''' Runs on a background thread and needs _request to be built already. The table maps page
-    ''' title to the id attribute, kept as a string. Hashtable.Add throws on a duplicate title.
+    ''' title to the id attribute, kept as a string. Of pages that share a title, the last is kept.
     ''' </summary>
     Private Sub FetchPages()
 
         Dim result As String = _request.ExecuteWebMethod("/ws/pages/all")
         Dim doc As New XmlDocument
-        doc.LoadXml(result)
+        Try
+            doc.LoadXml(result)
+        Catch ex As XmlException
+            ' An answer that is not XML is in the log already; it lists no pages.
+        End Try
         Dim nodes As XmlNodeList = doc.GetElementsByTagName("page")
         Dim ht As New Hashtable(nodes.Count)
         Dim i As Integer
         For i = 0 To nodes.Count - 1 Step 1
-            ht.Add(nodes(i).Attributes("title").Value, nodes(i).Attributes("id").Value)
+            ht(nodes(i).Attributes("title").Value) = nodes(i).Attributes("id").Value
         Next
         ' The field is assigned only after the table is complete, so the UI thread never sees a
         ' half-filled table.

@@ -1,5 +1,6 @@
 Imports System.Configuration
 Imports System.IO
+Imports System.Net
 Imports System.Reflection
 Imports System.Threading
 Imports System.Windows.Forms
@@ -135,14 +136,33 @@ Public Class BackPackAPITests
     End Sub
 
     <Fact>
-    Public Sub LeavingTheCredentialsListsTheServicePages()
+    Public Sub LeavingTheCredentialsListsTheServicePagesAndLoadPagesTakesEditedOnes()
         Dim doc As New XmlDocument
         doc.LoadXml("<page><title>Listed page</title><description/></page>")
-        Call New BackPackRequest("acme", ApiKey, AddressOf Console.WriteLine).ExecuteWebMethod("/ws/pages/new", doc.DocumentElement)
+        ' Two pages share the title.
+        Dim request As New BackPackRequest("acme", ApiKey, AddressOf Console.WriteLine)
+        request.ExecuteWebMethod("/ws/pages/new", doc.DocumentElement)
+        request.ExecuteWebMethod("/ws/pages/new", doc.DocumentElement)
 
         Connect()
 
         Assert.Contains("Listed page", _form.listBoxPages.Items.Cast(Of String)())
+        _form.txtApiKey.Text = "wrong-key"
+        Assert.Empty(LoadPages())
+
+        ' An answer that is not XML lists no pages and leaves Load Pages usable.
+        Dim listener As New HttpListener
+        listener.Prefixes.Add(String.Format(ConfigurationManager.AppSettings("ServiceUrl"), "plain") & "/")
+        listener.Start()
+        listener.BeginGetContext(Sub(result)
+                                     Using writer As New StreamWriter(listener.EndGetContext(result).Response.OutputStream)
+                                         writer.Write("Service unavailable")
+                                     End Using
+                                 End Sub, Nothing)
+        _form.txtAccountName.Text = "plain"
+        _form.txtApiKey.Text = ApiKey
+        Assert.Empty(LoadPages())
+        listener.Close()
     End Sub
 
     <Fact>
@@ -268,6 +288,7 @@ Public Class BackPackAPITests
 
     <Fact>
     Public Sub MissingCredentialsPageOrLinkNameAreReported()
+        _form.Button2.PerformClick()
         _form.btnLoadPages.PerformClick()
         Connect()
         _form.RadioButton2.Checked = True
@@ -277,7 +298,7 @@ Public Class BackPackAPITests
         _form.txtOther.Text = "No such page"
         _form.Button2.PerformClick()
 
-        Assert.True(WaitFor(Function() _messages.Count = 3))
-        Assert.Equal({"Please specify your account name and API Key.", "Please Select a Page First.", "Page Name misspelled or non-existant."}, _messages.Values)
+        Assert.True(WaitFor(Function() _messages.Count = 4))
+        Assert.Equal({"Please specify your account name and API Key.", "Please specify your account name and API Key.", "Please Select a Page First.", "Page Name misspelled or non-existant."}, _messages.Values)
     End Sub
 End Class
