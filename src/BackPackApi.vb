@@ -181,13 +181,13 @@ Public Class BackPackAPI
             Exit Sub
         End If
 
-        ' Stays Nothing for an unknown operation, so no thread is started.
+        ' Stays Nothing for an unknown operation, so nothing is sent.
         Dim ts As ThreadStart = Nothing
 
         Select Case _currentOperation
             Case PageOperation.Create
-                ' _webMethodPath is a field read by the worker thread, so it must be set before
-                ' the thread starts.
+                ' _webMethodPath is a field read by the method that ts runs, so it must be set
+                ' before ts runs.
                 _webMethodPath = "/ws/pages/new"
                 ts = New ThreadStart(AddressOf InvokeCreatePage)
             Case PageOperation.Show
@@ -224,11 +224,10 @@ Public Class BackPackAPI
                 MessageBox.Show("Woops.")
         End Select
 
+        ' The method reads the inputs here, on the UI thread, and sends the request on a
+        ' background thread.
         If ts IsNot Nothing Then
-            Dim t As New Thread(ts)
-            ' A background thread does not keep the process alive after the form closes.
-            t.IsBackground = True
-            t.Start()
+            ts.Invoke()
         End If
 
     End Sub
@@ -342,9 +341,20 @@ Public Class BackPackAPI
 
 
 #Region " Web Method Invocation "
+    ''' <summary>
+    ''' Sends the request on a background thread, so the window stays responsive. The request, path
+    ''' and elements are taken on the UI thread, so a later operation cannot change them.
+    ''' </summary>
+    Private Sub ExecuteInBackground(ByVal webMethodPath As String, ByVal ParamArray elements() As XmlElement)
+        Dim request As BackPackRequest = _request
+        Dim t As New Thread(Sub() request.ExecuteWebMethod(webMethodPath, elements))
+        ' A background thread does not keep the process alive after the form closes.
+        t.IsBackground = True
+        t.Start()
+    End Sub
     Private Sub InvokeSimpleMethod()
 
-        _request.ExecuteWebMethod(_webMethodPath)
+        ExecuteInBackground(_webMethodPath)
 
     End Sub
     Private Sub InvokeCreatePage()
@@ -356,7 +366,7 @@ Public Class BackPackAPI
         description.InnerText = txtPageBody.Text.Trim()
         node.AppendChild(title)
         node.AppendChild(description)
-        _request.ExecuteWebMethod(_webMethodPath, node)
+        ExecuteInBackground(_webMethodPath, node)
     End Sub
     Private Sub InvokeUpdateTitle()
         Dim doc As New XmlDocument
@@ -364,7 +374,7 @@ Public Class BackPackAPI
         Dim title As XmlElement = doc.CreateElement("title")
         title.InnerText = txtPageTitle.Text.Trim()
         node.AppendChild(title)
-        _request.ExecuteWebMethod(_webMethodPath, node)
+        ExecuteInBackground(_webMethodPath, node)
     End Sub
     Private Sub InvokeUpdateDescription()
         Dim doc As New XmlDocument
@@ -372,7 +382,7 @@ Public Class BackPackAPI
         Dim description As XmlElement = doc.CreateElement("description")
         description.InnerText = txtPageBody.Text.Trim()
         node.AppendChild(description)
-        _request.ExecuteWebMethod(_webMethodPath, node)
+        ExecuteInBackground(_webMethodPath, node)
     End Sub
     Private Sub InvokeLinkPage()
         Dim pageName As String = txtOther.Text.Trim()
@@ -389,7 +399,7 @@ Public Class BackPackAPI
         Dim doc As New XmlDocument
         Dim otherPage As XmlElement = doc.CreateElement("linked_page_id")
         otherPage.InnerText = pageId.ToString()
-        _request.ExecuteWebMethod(_webMethodPath, otherPage)
+        ExecuteInBackground(_webMethodPath, otherPage)
     End Sub
     Private Sub InvokeSharePage()
         Dim userEmails As String = txtOther.Text.Trim().Replace(",", Environment.NewLine)
@@ -408,7 +418,7 @@ Public Class BackPackAPI
         End If
         ' Sent in this order: email_addresses first, then page.
         Dim pages() As XmlElement = New XmlElement() {otherPages, page}
-        _request.ExecuteWebMethod(_webMethodPath, pages)
+        ExecuteInBackground(_webMethodPath, pages)
     End Sub
 #End Region
 
