@@ -4,7 +4,6 @@ Imports System.Threading
 Public Class BackPackAPI
     Private _request As BackPackRequest
     Private _pages As Hashtable
-    Private _logMessage As String
     Private _currentOperation As PageOperation
     Private _currentPageId As Integer
     Private _webMethodPath As String
@@ -261,18 +260,17 @@ Public Class BackPackAPI
     End Sub
     ''' <summary>
     ''' Worker threads call this through the logging delegate. Controls may only be touched on the
-    ''' UI thread, so the text is parked in a field and BeginInvoke queues BindLogMessage there.
+    ''' UI thread, so BeginInvoke queues BindLogMessage there with the text.
     ''' </summary>
     Private Sub OnLogged(ByVal info As String)
-        _logMessage = info
-        Me.BeginInvoke(New MethodInvoker(AddressOf BindLogMessage))
+        Me.BeginInvoke(New LoggingDelegate(AddressOf BindLogMessage), info)
     End Sub
     ''' <summary>
     ''' Runs on the UI thread only. Appends the message, then briefly focuses the log so
     ''' ScrollToCaret can scroll to the end, and hands focus back to whichever control had it.
     ''' </summary>
-    Private Sub BindLogMessage()
-        txtLog.Text += Environment.NewLine + _logMessage
+    Private Sub BindLogMessage(ByVal info As String)
+        txtLog.Text += Environment.NewLine + info
         Dim lastControl As Control = Me.ActiveControl
 
         txtLog.Focus()
