@@ -20,19 +20,11 @@ Public Class BackPackRequest
         _logDelegate = logDelegate
     End Sub
 
-    Public Function ExecuteWebMethod(ByVal path As String) As String
-        Return ExecuteWebMethod(path, New XmlElement() {})
-    End Function
-
-    Public Function ExecuteWebMethod(ByVal path As String, ByVal element As XmlElement) As String
-        Return ExecuteWebMethod(path, New XmlElement() {element})
-    End Function
-
     ''' <summary>
     ''' Runs on the form's worker threads, where an exception would end the program, so an error
     ''' status or an unreachable service is logged and returned as an unsuccessful response.
     ''' </summary>
-    Public Function ExecuteWebMethod(ByVal path As String, ByVal elements() As XmlElement) As String
+    Public Function ExecuteWebMethod(ByVal path As String, ByVal ParamArray elements() As XmlElement) As String
         Dim doc As New XmlDocument
         Dim request As XmlElement = doc.CreateElement("request")
         doc.AppendChild(request)
