@@ -131,16 +131,14 @@ Public Class BackPackAPI
 
     Private Sub RadioButton9_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadioButton9.CheckedChanged
         If RadioButton9.Checked Then
-            If RadioButton9.Checked Then
-                _currentOperation = PageOperation.Share
-                txtPageTitle.Enabled = False
-                txtPageBody.Enabled = False
-                txtOther.Enabled = True
-                ' Share reuses txtOther for the address list and is the only operation that shows
-                ' chkPublic.
-                lblOther.Text = "Email addresses delimited with commas"
-                chkPublic.Visible = True
-            End If
+            _currentOperation = PageOperation.Share
+            txtPageTitle.Enabled = False
+            txtPageBody.Enabled = False
+            txtOther.Enabled = True
+            ' Share reuses txtOther for the address list and is the only operation that shows
+            ' chkPublic.
+            lblOther.Text = "Email addresses delimited with commas"
+            chkPublic.Visible = True
         End If
     End Sub
 
@@ -315,7 +313,7 @@ Public Class BackPackAPI
         Dim nodes As XmlNodeList = doc.GetElementsByTagName("page")
         Dim ht As New Hashtable(nodes.Count)
         Dim i As Integer
-        For i = 0 To nodes.Count - 1 Step 1
+        For i = 0 To nodes.Count - 1
             ht(nodes(i).Attributes("title").Value) = nodes(i).Attributes("id").Value
         Next
         ' The field is assigned only after the table is complete, so the UI thread never sees a
@@ -403,12 +401,12 @@ Public Class BackPackAPI
         Dim userEmails As String = txtOther.Text.Trim().Replace(",", Environment.NewLine)
         Dim doc As New XmlDocument
         Dim page As XmlElement = doc.CreateElement("page")
-        Dim isPublic As XmlElement = doc.createelement("public")
+        Dim isPublic As XmlElement = doc.CreateElement("public")
         ' The flag is sent as "1" for public and "0" otherwise.
         isPublic.InnerText = IIf(chkPublic.Checked, "1", "0")
         page.AppendChild(isPublic)
 
-        Dim otherPages As XmlElement = doc.createElement("email_addresses")
+        Dim otherPages As XmlElement = doc.CreateElement("email_addresses")
 
         ' With no addresses the email_addresses element is still sent, just empty.
         If (userEmails.Length > 0) Then
