@@ -406,15 +406,14 @@ Public Class BackPackAPI
         isPublic.InnerText = IIf(chkPublic.Checked, "1", "0")
         page.AppendChild(isPublic)
 
-        Dim otherPages As XmlElement = doc.CreateElement("email_addresses")
+        Dim emailAddresses As XmlElement = doc.CreateElement("email_addresses")
 
         ' With no addresses the email_addresses element is still sent, just empty.
         If (userEmails.Length > 0) Then
-            otherPages.InnerText = userEmails
+            emailAddresses.InnerText = userEmails
         End If
         ' Sent in this order: email_addresses first, then page.
-        Dim pages() As XmlElement = New XmlElement() {otherPages, page}
-        ExecuteInBackground(_webMethodPath, pages)
+        ExecuteInBackground(_webMethodPath, emailAddresses, page)
     End Sub
 #End Region
 
